@@ -1004,6 +1004,12 @@ Public Class frmInformes
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Al cerrar, guarda que el último pantallazo se ha cerrado correctamente.
+    ''' </summary>
+    Private Sub frmInformes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        SaveSetting("Visualizer", "Entorno", "UltimoError", "SI")
+    End Sub
 
 #End Region
 

@@ -1,0 +1,3 @@
+Public Class frmDialog
+
+End Class
