@@ -5,6 +5,7 @@
 Public Module Ayudante
     Private Anfitrion As Form
     Private ReadOnly Respuestas As New Queue(Of Object)
+    Private FalloRespuesta As Exception
     ''' <summary>Textos de los mensajes mostrados desde la última llamada a EnUI.</summary>
     Public ReadOnly Mensajes As New List(Of String)
 
@@ -37,11 +38,13 @@ Public Module Ayudante
                              For Each r As Object In Contestar
                                  Respuestas.Enqueue(r)
                              Next
+                             FalloRespuesta = Nothing
                              Try
                                  Accion()
                              Catch ex As Exception
                                  Fallo = ex
                              End Try
+                             If FalloRespuesta IsNot Nothing Then Fallo = FalloRespuesta
                          End Sub)
         If Fallo IsNot Nothing Then
             Throw New Exception(Fallo.ToString, Fallo)
@@ -49,12 +52,19 @@ Public Module Ayudante
     End Sub
 
     Private Sub Responder(ByVal sender As Object, ByVal e As EventArgs)
-        For Each f As Form In Application.OpenForms
+        ' El diálogo más reciente es el último de la lista.
+        For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim f As Form = Application.OpenForms(i)
             If f.Modal AndAlso f.Visible Then
                 Dim r As Object = If(Respuestas.Count > 0, Respuestas.Dequeue(), Nothing)
                 Dim Botones As List(Of Button) = Controles(Of Button)(f)
                 If TypeOf r Is Action(Of Form) Then
-                    CType(r, Action(Of Form))(f)
+                    Try
+                        CType(r, Action(Of Form))(f)
+                    Catch ex As Exception
+                        FalloRespuesta = ex
+                        f.Close()
+                    End Try
                 ElseIf f.GetType.Name = "MessageBoxForm" Then
                     Mensajes.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                     Botones.Find(Function(b) r Is Nothing OrElse b.Text = CStr(r)).PerformClick()

@@ -45,6 +45,21 @@ Public Class PruebasInicio
     End Sub
 
     <Fact>
+    Public Sub InformacionMuestraElPuesto()
+        Dim Puesto As String = ""
+        EnUI(Sub()
+                 FenreZo.CalcularClaves()
+                 Informes().BtnInf.PerformClick()
+                 Informes().Close()
+             End Sub, New Action(Of Form)(Sub(d)
+                                             Puesto = CType(d, FenreZo.frmPass).TxPuesto.Text
+                                             d.Close()
+                                         End Sub))
+        Assert.Empty(Mensajes)
+        Assert.Equal(FenreZo.KeySeed, Puesto)
+    End Sub
+
+    <Fact>
     Public Sub AbrirCuboAñadePestañaSeleccionada()
         EnUI(Sub()
                  Dim Archivo As String = AbrirMuestra()
