@@ -148,7 +148,7 @@ Namespace ChartFX.WinForms
                     angulo += barrido
                 Next
                 g.DrawEllipse(Pens.Gray, x, area.Top, d, d)
-                g.DrawString(Series(s).Text, Font, Brushes.Black, x, area.Top + d + 4)
+                g.DrawString(Series(s).Text, Font, Brushes.Black, New RectangleF(area.Left + s * ancho, area.Top + d + 4, ancho, 28))
             Next
         End Sub
 
@@ -162,7 +162,7 @@ Namespace ChartFX.WinForms
             Dim dx As Double = area.Width / (x1 - x0 + 1), dy As Double = area.Height / (y1 - y0 + 1)
             g.DrawRectangle(Pens.Gray, area)
             For p As Integer = 0 To PointLabels.Count - 1
-                g.DrawString(PointLabels(p), Font, Brushes.Black, New RectangleF(2, CSng(area.Top + (p - y0 + 0.5) * dy - 6), area.Left - 4, 14))
+                g.DrawString(PointLabels(p), Font, Brushes.Black, New RectangleF(2, CSng(area.Top + (p - y0 + 0.5) * dy - 14), area.Left - 4, 28))
             Next
             For Each b As Bubble In Bubbles
                 Dim cx As Double = area.Left + (b.X - x0 + 0.5) * dx, cy As Double = area.Top + (b.Y - y0 + 0.5) * dy
