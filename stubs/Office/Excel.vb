@@ -311,10 +311,14 @@ Namespace Microsoft.Office.Interop.Excel
             If v Is Nothing OrElse TypeOf v Is DBNull OrElse (TypeOf v Is String AndAlso v = "") Then D.Remove(K(r, c)) Else D(K(r, c)) = v
         End Sub
 
-        ' Lo que mostraría la ventana de Excel: hoja, filas, columnas y la primera fila.
+        ' Lo que mostraría la ventana de Excel: hoja, filas, columnas y cada fila (la primera en la misma línea).
         Friend Sub Show()
             Dim rs = If(D.Count = 0, 0, D.Keys.Max(Function(x) Rw(x))), cs = If(D.Count = 0, 0, D.Keys.Max(Function(x) Cl(x)))
-            Console.WriteLine("Excel [{0}] {1}: {2} rows x {3} columns | {4}", B.Name, nm, rs, cs, String.Join(" | ", Enumerable.Range(1, cs).Select(Function(c) Convert.ToString(GetV(1, c)))))
+            Dim fila = Function(r As Integer) String.Join(" | ", Enumerable.Range(1, cs).Select(Function(c) Convert.ToString(GetV(r, c), Globalization.CultureInfo.InvariantCulture)))
+            Console.WriteLine("Excel [{0}] {1}: {2} rows x {3} columns | {4}", B.Name, nm, rs, cs, fila(1))
+            For r = 2 To rs
+                Console.WriteLine(vbTab & fila(r))
+            Next
         End Sub
     End Class
 
