@@ -1,3 +1,4 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' Ayudante de las pruebas: un hilo de interfaz propio donde corren todas, y respuestas a los
 ''' diálogos modales (mensajes, diálogos de fichero y formularios) en el orden en que salen.

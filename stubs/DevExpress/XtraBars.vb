@@ -81,7 +81,7 @@ Namespace DevExpress.XtraBars
         Public Images As ImageList
         Public MainMenu As Bar
         Public MaxItemId As Integer
-        Private _form As Control, iniciando As Boolean, menu As MenuStrip
+        Private _form As Control, iniciando As Boolean, menu As MenuStrip, fondo As Integer
 
         Public Sub New()
         End Sub
@@ -115,18 +115,27 @@ Namespace DevExpress.XtraBars
             menu = Nothing
             If _form Is Nothing OrElse MainMenu Is Nothing Then Return
             For Each it In Items : it.Entradas.Clear() : Next
-            menu = New MenuStrip With {.Name = "MainMenu", .ShowItemToolTips = True, .CanOverflow = True}
-            Agregar(menu.Items, MainMenu.LinksPersistInfo, True)
-            For Each d In DockControls
-                If d.Dock = DockStyle.Top Then d.Height = 0
-            Next
+            menu = New MenuStrip With {.Name = "MainMenu", .ShowItemToolTips = True, .LayoutStyle = ToolStripLayoutStyle.Flow}
+            Agregar(menu.Items, MainMenu.LinksPersistInfo)
+            For Each d In DockControls : d.Visible = False : Next
             _form.Controls.Add(menu)
-            menu.BringToFront()
+            AddHandler menu.SizeChanged, Sub() If _form.IsHandleCreated Then _form.BeginInvoke(New MethodInvoker(AddressOf Apartar)) Else Apartar()
+            Apartar()
             Dim f = TryCast(_form, System.Windows.Forms.Form)
             If f IsNot Nothing Then f.MainMenuStrip = menu
         End Sub
 
-        Private Sub Agregar(dest As ToolStripItemCollection, links As List(Of LinkPersistInfo), barra As Boolean)
+        ' Como el área de la barra: los controles no acoplados quedan debajo del menú y conservan su borde inferior
+        ' (tras la distribución en curso, que fija sus anclajes).
+        Private Sub Apartar()
+            Dim b = menu.Bottom
+            For Each c As Control In _form.Controls
+                If c IsNot menu AndAlso c.Dock = DockStyle.None AndAlso (c.Top < b OrElse c.Top = fondo) Then c.SetBounds(c.Left, b, c.Width, c.Bottom - b)
+            Next
+            fondo = b
+        End Sub
+
+        Private Sub Agregar(dest As ToolStripItemCollection, links As List(Of LinkPersistInfo))
             For Each l In links
                 Dim it = l.Item
                 If it.Visibility = BarItemVisibility.Never Then Continue For
@@ -134,11 +143,10 @@ Namespace DevExpress.XtraBars
                 Dim m As New ToolStripMenuItem(it.Caption) With {.Name = it.Name, .Tag = it, .Enabled = it.Enabled, .ToolTipText = it.Caption}
                 If it.SuperTip IsNot Nothing AndAlso it.SuperTip.Items.Count > 0 Then m.ToolTipText = it.SuperTip.Items(0).Text
                 If Images IsNot Nothing AndAlso it.ImageIndex >= 0 AndAlso it.ImageIndex < Images.Images.Count Then m.Image = Images.Images(it.ImageIndex)
-                If barra AndAlso m.Image IsNot Nothing Then m.DisplayStyle = ToolStripItemDisplayStyle.Image ' en la barra, solo la imagen
                 If it.Alignment = BarItemLinkAlignment.Right Then m.Alignment = ToolStripItemAlignment.Right
                 AddHandler m.Click, Sub(s, e) DirectCast(s.Tag, BarItem).PerformClick()
                 it.Entradas.Add(m)
-                If TypeOf it Is BarSubItem Then Agregar(m.DropDownItems, DirectCast(it, BarSubItem).LinksPersistInfo, False)
+                If TypeOf it Is BarSubItem Then Agregar(m.DropDownItems, DirectCast(it, BarSubItem).LinksPersistInfo)
                 dest.Add(m)
             Next
         End Sub

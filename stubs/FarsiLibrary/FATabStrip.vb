@@ -125,6 +125,7 @@ Namespace FarsiLibrary.Win
         End Sub
 
         Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
+            e.Control.Visible = False
             If e.Control Is _sel Then
                 _sel = Nothing
                 If Controls.Count > 0 AndAlso Not Disposing Then SelectedItem = Controls(Controls.Count - 1)
