@@ -84,24 +84,30 @@ Namespace ContourComponents.OLAP
     End Class
 
     Public Class ContourPrintReport
-        ' Vista previa de impresión: la rejilla al ancho de la página, cortada entre filas.
+        ' Vista previa sin impresora (Mono no deja usar PrintDocument sin una): páginas A4 a 100 ppp
+        ' pintadas en imágenes, la rejilla al ancho de la página y cortada entre filas.
         Public Shared Sub Print(grid As ContourGrid, flags As PrintReportFlags)
-            Dim d As New Printing.PrintDocument, top = 0
-            AddHandler d.BeginPrint, Sub() top = 0
-            AddHandler d.PrintPage, Sub(s As Object, e As Printing.PrintPageEventArgs)
-                                        Dim g = e.Graphics, m = e.MarginBounds
-                                        g.SetClip(Rectangle.Empty)
-                                        Dim z = grid.Render(g, True), ys = grid.Ys.ToList, sc = Math.Min(1.0F, m.Width / CSng(Math.Max(1, z.Width))), ph = CInt(m.Height / sc)
-                                        g.SetClip(m)
-                                        g.TranslateTransform(m.Left, m.Top)
-                                        g.ScaleTransform(sc, sc)
-                                        g.TranslateTransform(0, -top)
-                                        grid.Render(g, True)
-                                        top = ys.Where(Function(b) b > top AndAlso b <= top + ph).DefaultIfEmpty(top + ph).Max
-                                        e.HasMorePages = top < z.Height
-                                    End Sub
-            Using p As New PrintPreviewDialog With {.Document = d, .Width = 900, .Height = 650}
-                p.ShowDialog()
+            Dim m As New Rectangle(50, 50, 727, 1069), top = 0, z As Size, ys As List(Of Integer)
+            Using b As New Bitmap(1, 1), g = Graphics.FromImage(b)
+                z = grid.Render(g, True)
+                ys = grid.Ys.ToList
+            End Using
+            Dim sc = Math.Min(1.0F, m.Width / CSng(Math.Max(1, z.Width))), ph = CInt(m.Height / sc)
+            Using f As New Form With {.Text = "Vista previa", .Width = 900, .Height = 650, .StartPosition = FormStartPosition.CenterParent}, p As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.Gray}
+                Do
+                    Dim b As New Bitmap(827, 1169), g = Graphics.FromImage(b), nt = ys.Where(Function(y) y > top AndAlso y <= top + ph).DefaultIfEmpty(top + ph).Max
+                    g.Clear(Color.White)
+                    g.SetClip(New Rectangle(m.Left, m.Top, m.Width, CInt((nt - top) * sc) + 1))
+                    g.TranslateTransform(m.Left, m.Top)
+                    g.ScaleTransform(sc, sc)
+                    g.TranslateTransform(0, -top)
+                    grid.Render(g, True)
+                    g.Dispose()
+                    p.Controls.Add(New PictureBox With {.Image = b, .SizeMode = PictureBoxSizeMode.AutoSize, .Margin = New Padding(10)})
+                    top = nt
+                Loop While top < z.Height
+                f.Controls.Add(p)
+                f.ShowDialog()
             End Using
         End Sub
     End Class
