@@ -1,4 +1,3 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' El cubo en la ventana de informes: girar, plegar, ordenar, filtros, guardar y abrir cubos y
 ''' formatos, informes HTML, Word y PDF, y vista previa, por los botones del menú.
