@@ -45,6 +45,15 @@ Public Class PruebasInicio
     End Sub
 
     <Fact>
+    Public Sub AsociarExtensionRegistraElVerbo()
+        FenreZo.AsociarExtension("cube", "/opt/FenreZo.exe", "PELRAVEL", "open", "PELRAVEL CUBE")
+        Using Clases As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Classes")
+            Assert.Equal("PELRAVEL", Clases.OpenSubKey(".cube").GetValue(""))
+            Assert.Equal("""/opt/FenreZo.exe"" ""%1""", Clases.OpenSubKey("PELRAVEL\shell\open\command").GetValue(""))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InformacionMuestraElPuesto()
         Dim Puesto As String = ""
         EnUI(Sub()

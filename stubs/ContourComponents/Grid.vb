@@ -69,7 +69,7 @@ Namespace ContourComponents.OLAP
         Public ReadOnly Property DimFilter As New GridElementStyle(Color.LightGoldenrodYellow, Color.Black)
         Public ReadOnly Property FactsList As New GridElementStyle(Color.DarkGreen, Color.White, True)
         Public Property DataGridColor As Color = Color.LightGray
-        Public Property DimLevelGradient As Color = Color.White
+        Public Property DimLevelGradient As Color = Color.Empty
         Public Property DimLevelGradientStep As Integer = 30
         Public Property FocusRectColor As Color = Color.Black
         Public Property OutsideBarBackColor As Color = Color.White
@@ -121,11 +121,15 @@ Namespace ContourComponents.OLAP
             Return View.Cube.CubeDims.Where(Function(d) f.IsFiltered(d.Name)).Select(Function(d) d.Name & ": " & String.Join(", ", d.Values.Where(Function(x) Not f.Hidden(d.Name).Contains(x)))).ToList
         End Function
 
-        ' Tipos de celda: 0 esquina, 1 título de dimensión, 2 valor, 3 total general, 4 hecho, 5 dato, 6 dato total.
+        ' Tipos de celda: 0 esquina, 1 título de dimensión, -1 - nivel valor, 3 total general, 4 hecho, 5 dato, 6 dato total.
         Friend Function Sty(k As Integer, s As String) As GridElementStyle
             Select Case k
                 Case 1 : Return If(View.Slice.DimensionsFilter.IsFiltered(s), DimTitleFilteredStyle, DimTitleStyle)
-                Case 2 : Return DimValueStyle
+                Case Is < 0
+                    ' Valor de dimensión: DimLevelGradient, si se ha dado, más claro en cada nivel.
+                    If DimLevelGradient.IsEmpty Then Return DimValueStyle
+                    Dim n = (-1 - k) * DimLevelGradientStep, g = DimLevelGradient
+                    Return New GridElementStyle(Color.FromArgb(Math.Min(255, g.R + n), Math.Min(255, g.G + n), Math.Min(255, g.B + n)), DimValueStyle.ForeColor) With {.Font = DimValueStyle.Font}
                 Case 3 : Return DimGrandTotalValueStyle
                 Case 4 : Return FactsHeading
                 Case 6 : Return DimTotalValueStyle
@@ -152,7 +156,7 @@ Namespace ContourComponents.OLAP
                 Dim s = w.Sections(r)
                 For i = 0 To lead - 1
                     t(hr + r, i) = If(s.IsGT And i = 0, "Total", If(i < w.Width, s.Datapoint.GetDimValue(i), ""))
-                    k(hr + r, i) = If(s.IsGT, 3, 2)
+                    k(hr + r, i) = If(s.IsGT, 3, -1 - i)
                 Next
             Next
             For i = 0 To h.Length - 1
@@ -161,7 +165,7 @@ Namespace ContourComponents.OLAP
                     Dim c = lead + i * nf + j
                     For d = 0 To h.Width - 1
                         t(d, c) = If(s.IsGT And d = 0, "Total", s.Datapoint.GetDimValue(d))
-                        k(d, c) = If(s.IsGT, 3, 2)
+                        k(d, c) = If(s.IsGT, 3, -1 - d)
                     Next
                     t(hr - 1, c) = Cap(fs(j))
                     k(hr - 1, c) = 4
