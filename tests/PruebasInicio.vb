@@ -83,6 +83,20 @@ Public Class PruebasInicio
     End Sub
 
     <Fact>
+    Public Sub InformesAbreAlCargarElCuboEntregado()
+        EnUI(Sub()
+                 Dim Archivo As String = IO.Path.Combine(Carpeta(), "entregado.cube")
+                 File.WriteAllBytes(Archivo, Global.FenreZo.My.Resources.cubo)
+                 SaveSetting("Visualizer", "Entorno", "FicheroCubo", Archivo)
+                 Dim f As FenreZo.frmInformes = Informes()
+                 Assert.Equal("entregado.cube", f.FatTabCnt.SelectedItem.Caption)
+                 Assert.Equal("", GetSetting("Visualizer", "Entorno", "FicheroCubo", "NO EXISTE"))
+                 Assert.Equal("SI", GetSetting("Visualizer", "Entorno", "ComprobacionInicial", "NO EXISTE"))
+                 f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FicheroCuboSeAbreUnaVezAlTomarElFoco()
         EnUI(Sub()
                  Dim Archivo As String = AbrirMuestra()
