@@ -76,7 +76,9 @@ Namespace ContourComponents.OLAP
         Public Function GetFont(face As String) As Byte() Implements IFontResolver.GetFont
             For Each n In If(face = "B", {"DejaVuSans-Bold.ttf", "arialbd.ttf", "*.ttf"}, {"DejaVuSans.ttf", "arial.ttf", "*.ttf"})
                 For Each d In {Environment.GetFolderPath(Environment.SpecialFolder.Fonts), "/usr/share/fonts"}
-                    If d <> "" AndAlso IO.Directory.Exists(d) AndAlso IO.Directory.GetFiles(d, n, IO.SearchOption.AllDirectories).Length > 0 Then Return IO.File.ReadAllBytes(IO.Directory.GetFiles(d, n, IO.SearchOption.AllDirectories)(0))
+                    If d = "" OrElse Not IO.Directory.Exists(d) Then Continue For
+                    Dim fs = IO.Directory.GetFiles(d, n, IO.SearchOption.AllDirectories)
+                    If fs.Length > 0 Then Return IO.File.ReadAllBytes(fs(0))
                 Next
             Next
             Return Nothing
