@@ -38,9 +38,12 @@ Public Module Graficos
     End Function
 
     ' Pasa la vista actual del grid al grafico de FrmChartFx: un punto por seccion vertical y una
-    ' serie por seccion horizontal y dato visible. Una celda no valida vale 0.
+    ' serie por seccion horizontal y dato visible. Una celda no valida vale 0. Solo las celdas: la
+    ' copia de la vista deja fuera los totales generales; el grid conserva los suyos.
     Private Function CargarDatos(ByVal grid As ContourComponents.OLAP.ContourGrid, ByVal titulo As String) As Global.ChartFX.WinForms.Chart
-        Dim vista = grid.View
+        Dim vista = grid.View.Clone()
+        vista.NoGrandTotals = True
+        vista.Active = grid.View.Active
         Dim graf As Global.ChartFX.WinForms.Chart = FrmChartFx.Chart1
         FrmChartFx.Text = titulo
         graf.Series.Clear()

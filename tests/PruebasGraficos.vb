@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class PruebasGraficos
 
-    ' Filas del cubo de ejemplo leídas aparte; Suma: las de ese "Zona - Ciudad" y producto ("Total" = todos).
+    ' Filas del cubo de ejemplo leídas aparte; Suma: las de ese "Zona - Ciudad" y producto.
     Private Shared Function Filas() As IEnumerable(Of DataRow)
         Dim ds As New DataSet
         ds.ReadXml(New MemoryStream(Global.FenreZo.My.Resources.cubo))
@@ -11,7 +11,7 @@ Public Class PruebasGraficos
     End Function
 
     Private Shared Function Suma(ByVal Punto As String, ByVal Producto As String, ByVal Dato As String) As Double
-        Return Filas().Where(Function(r) (Punto = "Total" OrElse CStr(r!Zona) & " - " & CStr(r!Ciudad) = Punto) AndAlso (Producto = "Total" OrElse CStr(r!Producto) = Producto)).Sum(Function(r) CDbl(r(Dato)))
+        Return Filas().Where(Function(r) CStr(r!Zona) & " - " & CStr(r!Ciudad) = Punto AndAlso CStr(r!Producto) = Producto).Sum(Function(r) CDbl(r(Dato)))
     End Function
 
     Private Shared Function Grafico() As ChartFX.WinForms.Chart
@@ -29,9 +29,11 @@ Public Class PruebasGraficos
                  f.BtnLines.PerformClick()
                  Dim c As ChartFX.WinForms.Chart = Grafico()
                  Assert.Equal(ChartFX.WinForms.Gallery.Lines, c.Gallery)
-                 Dim Puntos = Filas().Select(Function(r) CStr(r!Zona) & " - " & CStr(r!Ciudad)).Distinct.Concat({"Total"})
+                 ' Solo las celdas: sin el punto ni las series de los totales, que el grid conserva.
+                 Dim Puntos = Filas().Select(Function(r) CStr(r!Zona) & " - " & CStr(r!Ciudad)).Distinct
                  Assert.Equal(Puntos.OrderBy(Function(p) p), c.PointLabels.OrderBy(Function(p) p))
-                 Dim Series = Filas().Select(Function(r) CStr(r!Producto)).Distinct.Concat({"Total"}).SelectMany(Function(p) {p & " - Unidades", p & " - Importe"})
+                 Assert.Equal(Puntos.Count + 1, Rejilla().View.VerticalAxis.Length)
+                 Dim Series = Filas().Select(Function(r) CStr(r!Producto)).Distinct.SelectMany(Function(p) {p & " - Unidades", p & " - Importe"})
                  Assert.Equal(Series.OrderBy(Function(s) s), c.Series.Select(Function(s) s.Text).OrderBy(Function(s) s))
                  For Each s In c.Series
                      Dim Partes() As String = s.Text.Split({" - "}, StringSplitOptions.None)

@@ -36,19 +36,23 @@ Public Class PruebasInterfaz
                  AbrirMuestra()
                  Dim f As FenreZo.frmInformes = Informes()
                  Dim Azul As Color = Color.FromArgb(14, 66, 121)
-                 ' El tema oscuro pone en las rejillas el color de texto de la piel; los demás, el azul fijo.
-                 For Each t In {Tuple.Create(f.ThCaramel, True), Tuple.Create(f.ThMoneyTwins, False)}
-                     t.Item1.PerformClick()
+                 ' El tema oscuro pone en las rejillas el color de texto de la piel; los demás, el azul fijo
+                 ' sobre fondo claro. La rejilla a la vista se repinta en el acto.
+                 For Each t In {f.ThDevStyle, f.ThCaramel, f.ThMoneyTwins, f.Lilian, f.ThDevStyleDark, f.ThiMaginary, f.ThBlack, f.ThBlue}
+                     Dim Oscuro As Boolean = t.Caption = "DevExpress Dark Style", Repintada As Boolean = False
+                     AddHandler CType(f.FatTabCnt.SelectedItem.Controls(0), Control).Invalidated, Sub() Repintada = True
+                     t.PerformClick()
+                     Assert.True(Repintada, t.Caption)
                      Dim g As DevExpress.XtraEditors.GroupControl = Global.FenreZo.My.MyProject.Forms.frmPass.Gr2
-                     Assert.Equal(t.Item1.Caption, GetSetting("Visualizer", "Inicio", "Tema", ""))
-                     Assert.Equal(Not t.Item2, g.BackColor.GetBrightness > 0.5)
-                     Assert.Equal(t.Item2, g.ForeColor.GetBrightness > 0.5)
+                     Assert.Equal(t.Caption, GetSetting("Visualizer", "Inicio", "Tema", ""))
+                     Assert.True(Oscuro <> (g.BackColor.GetBrightness > 0.5), t.Caption)
+                     Assert.True(Oscuro = (g.ForeColor.GetBrightness > 0.5), t.Caption)
                      Assert.Equal(g.BackColor, f.BackColor)
                      Assert.Equal(2, f.FatTabCnt.Items.Count)
                      For i As Integer = 0 To 1
                          Dim r As ContourComponents.OLAP.ContourGrid = CType(f.FatTabCnt.Items(i).Controls(0), ContourComponents.OLAP.ContourGrid)
                          Assert.Equal(g.BackColor, r.DimTitleStyle.BackColor)
-                         Assert.Equal(If(t.Item2, g.ForeColor, Azul), r.DimTitleStyle.ForeColor)
+                         Assert.Equal(If(Oscuro, g.ForeColor, Azul), r.DimTitleStyle.ForeColor)
                      Next
                  Next
                  f.Close()

@@ -69,7 +69,6 @@ Namespace ContourComponents.OLAP
         Public ReadOnly Property DimFilter As New GridElementStyle(Color.LightGoldenrodYellow, Color.Black)
         Public ReadOnly Property FactsList As New GridElementStyle(Color.DarkGreen, Color.White, True)
         Public Property DataGridColor As Color = Color.LightGray
-        Public Property DimLevelGradient As Color = Color.Empty
         Public Property DimLevelGradientStep As Integer = 30
         Public Property FocusRectColor As Color = Color.Black
         Public Property OutsideBarBackColor As Color = Color.White
@@ -77,6 +76,7 @@ Namespace ContourComponents.OLAP
         Public Property FlatStyle As FlatStyle = FlatStyle.Standard
         Public Property BorderStyle As BorderStyle
         Private _ww As Boolean
+        Private _dlg As Color = Color.Empty
         Friend Ys As New List(Of Integer)
         Private Xs, Rs As Integer(), HR, Lead As Integer
 
@@ -87,6 +87,17 @@ Namespace ContourComponents.OLAP
             ResizeRedraw = True
             AutoScroll = True
         End Sub
+
+        ' El tema la da junto con los estilos: la rejilla se repinta con los nuevos colores.
+        Public Property DimLevelGradient As Color
+            Get
+                Return _dlg
+            End Get
+            Set(value As Color)
+                _dlg = value
+                Invalidate()
+            End Set
+        End Property
 
         Public Property WordWrap As Boolean
             Get

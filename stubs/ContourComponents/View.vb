@@ -88,6 +88,8 @@ Namespace ContourComponents.OLAP
             c.NoGrandTotals = NoGrandTotals
             For i = 0 To 1
                 c.A(i).Lvl = A(i).Lvl
+                c.A(i).SortKey = A(i).SortKey
+                c.A(i).SortFact = A(i).SortFact
             Next
             c.Active = Active
             Return c

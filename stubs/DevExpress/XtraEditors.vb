@@ -46,7 +46,7 @@ Namespace DevExpress.LookAndFeel
     Public Class UserLookAndFeel
         Private Const Pieles = "Money Twins=CDDEF6,15428B;DevExpress Style=F7F7F9,201F35;DevExpress Dark Style=454545,F0F0F0;" &
             "Metropolis=FFFFFF,5A5A5A;VS2010=CED4DF,1B293E;Seven Classic=E7ECF4,1E1E1E;Office 2010 Blue=D6E3F2,1E395B;" &
-            "Office 2010 Black=383838,FAFAFA;Office 2010 Silver=E9ECEF,3B3B3B"
+            "Office 2010 Black=D7D7D7,1E1E1E;Office 2010 Silver=E9ECEF,3B3B3B"
         Private Shared Actual As String = "DevExpress Style"
         Private Shared ReadOnly Vivos As New List(Of Control)
 
