@@ -43,7 +43,6 @@ Public Module Graficos
     Private Function CargarDatos(ByVal grid As ContourComponents.OLAP.ContourGrid, ByVal titulo As String) As Global.ChartFX.WinForms.Chart
         Dim vista = grid.View.Clone()
         vista.NoGrandTotals = True
-        vista.Active = grid.View.Active
         Dim graf As Global.ChartFX.WinForms.Chart = FrmChartFx.Chart1
         FrmChartFx.Text = titulo
         graf.Series.Clear()

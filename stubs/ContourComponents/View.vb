@@ -12,9 +12,8 @@ Namespace ContourComponents.OLAP
         Public ReadOnly Property Dims As New NamedList(Of ViewDim)
         Public ReadOnly Property Facts As FactCollection
         Public Property NoTotals As Boolean
-        Public Property NoGrandTotals As Boolean
         Private ReadOnly A(1) As ViewAxis
-        Private _t, _on As Boolean
+        Private _t, _on, _ngt As Boolean
         Private ReadOnly Sums As New Dictionary(Of String, Double())
 
         Public Sub New(slice As Slice)
@@ -51,6 +50,16 @@ Namespace ContourComponents.OLAP
             End Get
             Set(value As Boolean)
                 _t = value
+                Compute()
+            End Set
+        End Property
+
+        Public Property NoGrandTotals As Boolean
+            Get
+                Return _ngt
+            End Get
+            Set(value As Boolean)
+                _ngt = value
                 Compute()
             End Set
         End Property
