@@ -116,6 +116,21 @@ Public Module Programa
         Return c
     End Function
 
+    ''' <summary>Sin informes abiertos: los botones de informe deshabilitados y la tira oculta.</summary>
+    Public Sub SinInformes(ByVal f As FenreZo.frmInformes)
+        For Each b As DevExpress.XtraBars.BarItem In {f.BtnExcel, f.BtnSave, f.BtnPrint, f.BtnRotate, f.BtnCollapse, f.BtnExpand, f.BtnOrdenarAbajo, f.BtnOrdenDer, f.BtnQuitarOrden, f.BtnJustificar, f.BtnFooter, f.BtnGraphics, f.BtnHtml, f.BtnWord, f.Btnpdf, f.BtnEmail, f.BtnFormat, f.BtnFilters}
+            Assert.False(b.Enabled, b.Name)
+        Next
+        Assert.False(f.FatTabCnt.Visible)
+    End Sub
+
+    ''' <summary>Filas de un cubo (el de ejemplo si no se da), de un año si se da, leídas aparte con un DataSet.</summary>
+    Public Function Filas(Optional ByVal Cubo As Byte() = Nothing, Optional ByVal Año As String = Nothing) As List(Of DataRow)
+        Dim ds As New DataSet
+        ds.ReadXml(New MemoryStream(If(Cubo, Global.FenreZo.My.Resources.cubo)))
+        Return ds.Tables("Row").Rows.Cast(Of DataRow).Where(Function(r) Año Is Nothing OrElse CStr(r("Año")) = Año).ToList
+    End Function
+
     ''' <summary>La rejilla de la pestaña seleccionada.</summary>
     Public Function Rejilla() As ContourComponents.OLAP.ContourGrid
         Return CType(Informes().FatTabCnt.SelectedItem.Controls(0), ContourComponents.OLAP.ContourGrid)

@@ -5,17 +5,10 @@
 Public Class PruebasCubo
     Private Const H As String = "Producto", Z As String = "Zona", C As String = "Ciudad", I As String = "Importe"
 
-    ' Filas del cubo de ejemplo leídas del fichero.
-    Private Function Filas(Optional Año As String = "") As IEnumerable(Of DataRow)
-        Dim ds As New DataSet
-        ds.ReadXml(New MemoryStream(Global.FenreZo.My.Resources.cubo))
-        Return ds.Tables("Row").Select().Where(Function(r) Año = "" OrElse CStr(r("Año")) = Año)
-    End Function
-
     ' Sumas del hecho por celda "claveH|claveV" (clave "" = total), calculadas de las filas.
-    Private Function Esperado(Hecho As String, Hs() As String, Vs() As String, Optional Año As String = "") As Dictionary(Of String, Double)
+    Private Function Esperado(Hecho As String, Hs() As String, Vs() As String, Optional Año As String = Nothing) As Dictionary(Of String, Double)
         Dim d As New Dictionary(Of String, Double)
-        For Each r In Filas(Año)
+        For Each r In Filas(, Año)
             For Each a In {String.Join("/", Hs.Select(Function(n) CStr(r(n)))), ""}
                 For Each b In {String.Join("/", Vs.Select(Function(n) CStr(r(n)))), ""}
                     d(a & "|" & b) = If(d.ContainsKey(a & "|" & b), d(a & "|" & b), 0) + Val(r(Hecho))

@@ -4,13 +4,6 @@
 Public Class PruebasExportar
     Private Const NS As String = "urn:schemas-microsoft-com:office:spreadsheet"
 
-    ' Filas del cubo (de un año, si se da), leídas con un DataSet.
-    Private Function Filas(ByVal Cubo As Byte(), Optional ByVal Año As String = Nothing) As List(Of DataRow)
-        Dim ds As New DataSet
-        ds.ReadXml(New MemoryStream(Cubo))
-        Return ds.Tables("Row").Rows.Cast(Of DataRow).Where(Function(r) Año Is Nothing OrElse CStr(r("Año")) = Año).ToList
-    End Function
-
     Private Function Productos() As List(Of String)
         Return Filas(Global.FenreZo.My.Resources.cubo).Select(Function(r) CStr(r("Producto"))).Distinct.OrderBy(Function(p) p).ToList
     End Function

@@ -3,13 +3,7 @@
 ''' </summary>
 Public Class PruebasGraficos
 
-    ' Filas del cubo de ejemplo leídas aparte; Suma: las de ese "Zona - Ciudad" y producto.
-    Private Shared Function Filas() As IEnumerable(Of DataRow)
-        Dim ds As New DataSet
-        ds.ReadXml(New MemoryStream(Global.FenreZo.My.Resources.cubo))
-        Return ds.Tables("Row").Rows.Cast(Of DataRow)()
-    End Function
-
+    ' Suma de las filas del cubo de ejemplo de ese "Zona - Ciudad" y producto.
     Private Shared Function Suma(ByVal Punto As String, ByVal Producto As String, ByVal Dato As String) As Double
         Return Filas().Where(Function(r) CStr(r!Zona) & " - " & CStr(r!Ciudad) = Punto AndAlso CStr(r!Producto) = Producto).Sum(Function(r) CDbl(r(Dato)))
     End Function

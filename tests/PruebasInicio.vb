@@ -7,10 +7,7 @@ Public Class PruebasInicio
     Public Sub InformesCargaSinInformes()
         EnUI(Sub()
                  Dim f As FenreZo.frmInformes = Informes()
-                 For Each b As DevExpress.XtraBars.BarItem In {f.BtnExcel, f.BtnSave, f.BtnPrint, f.BtnRotate, f.BtnCollapse, f.BtnExpand, f.BtnOrdenarAbajo, f.BtnOrdenDer, f.BtnQuitarOrden, f.BtnJustificar, f.BtnFooter, f.BtnGraphics, f.BtnHtml, f.BtnWord, f.Btnpdf, f.BtnEmail, f.BtnFormat, f.BtnFilters}
-                     Assert.False(b.Enabled, b.Name)
-                 Next
-                 Assert.False(f.FatTabCnt.Visible)
+                 SinInformes(f)
                  f.Close()
              End Sub)
     End Sub

@@ -5,9 +5,7 @@ Public Class PruebasInterfaz
 
     ' Valores distintos de una columna en las filas del cubo de ejemplo.
     Private Function Distintos(ByVal Columna As String) As Integer
-        Dim ds As New DataSet
-        ds.ReadXml(New MemoryStream(Global.FenreZo.My.Resources.cubo))
-        Return ds.Tables("Row").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(Columna))).Distinct.Count
+        Return Filas().Select(Function(r) CStr(r(Columna))).Distinct.Count
     End Function
 
     <Fact>
@@ -38,9 +36,11 @@ Public Class PruebasInterfaz
                  Dim Azul As Color = Color.FromArgb(14, 66, 121)
                  ' El tema oscuro pone en las rejillas el color de texto de la piel; los demás, el azul fijo
                  ' sobre fondo claro. La rejilla a la vista se repinta en el acto.
+                 Dim Repintada As Boolean
+                 AddHandler Rejilla().Invalidated, Sub() Repintada = True
                  For Each t In {f.ThDevStyle, f.ThCaramel, f.ThMoneyTwins, f.Lilian, f.ThDevStyleDark, f.ThiMaginary, f.ThBlack, f.ThBlue}
-                     Dim Oscuro As Boolean = t.Caption = "DevExpress Dark Style", Repintada As Boolean = False
-                     AddHandler CType(f.FatTabCnt.SelectedItem.Controls(0), Control).Invalidated, Sub() Repintada = True
+                     Dim Oscuro As Boolean = t.Caption = "DevExpress Dark Style"
+                     Repintada = False
                      t.PerformClick()
                      Assert.True(Repintada, t.Caption)
                      Dim g As DevExpress.XtraEditors.GroupControl = Global.FenreZo.My.MyProject.Forms.frmPass.Gr2
@@ -74,10 +74,7 @@ Public Class PruebasInterfaz
                  Assert.True(f.FatTabCnt.Visible)
                  f.FatTabCnt.Items.Remove(Primera)
                  Assert.Equal(0, f.FatTabCnt.Items.Count)
-                 For Each b As DevExpress.XtraBars.BarItem In {f.BtnSave, f.BtnRotate, f.BtnExcel, f.BtnGraphics, f.BtnFilters}
-                     Assert.False(b.Enabled, b.Name)
-                 Next
-                 Assert.False(f.FatTabCnt.Visible)
+                 SinInformes(f)
                  f.Close()
              End Sub)
     End Sub
