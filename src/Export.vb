@@ -105,6 +105,9 @@ Public Module Export
         If vartemp = 5 Then ' Format Cubo files (*.cmtd)|*.cmtd
             strpattern = "Format Cube files (*.cmtd)|*.cmtd"
         End If
+        If vartemp = 6 Then ' "PDF files (*.pdf)|*.pdf"
+            strpattern = "PDF files (*.pdf)|*.pdf"
+        End If
         sfd.Filter = strpattern
         sfd.FilterIndex = 2
         sfd.RestoreDirectory = True
@@ -425,12 +428,13 @@ Public Module Export
                 rng = Nothing
 
                 objApp.Range("A1:A1").Select()
-                ' Alerts are turned off so quitting the instance that holds the temporary workbook
-                ' does not prompt.
+                ' Alerts are turned off so closing the temporary workbook does not prompt. The
+                ' instance stays open for the next sheet and quits after the last one.
                 objWb.DisplayAlerts = False
-                objWb.Application.Quit()
+                objWb.Workbooks.Close()
 
             Next
+            objWb.Application.Quit()
 
             objApp.Sheets(1).select()
             objApp.Visible = True
@@ -516,8 +520,8 @@ Public Module Export
             If (vwN.VerticalAxis.Length > 3000) Or (vwN.HorizontalAxis.Length > 3000) Then
 
                 rp = MessageBox.Show("La exportación tiene: " & vbCrLf & _
-                            grd.View.VerticalAxis.Length & " filas y" & vbCrLf & _
-                            grd.View.HorizontalAxis.Length & " columnas." & vbCrLf & _
+                            vwN.VerticalAxis.Length & " filas y" & vbCrLf & _
+                            vwN.HorizontalAxis.Length & " columnas." & vbCrLf & _
                             "El tiempo de exportación será elevado." & vbCrLf & vbCrLf & _
                             "¿Está seguro que quiere continuar?", _
                                   "PELRAVEL Visualizer", _

@@ -27,8 +27,9 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
         Else
             Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
-            ' SwapChk is one flag for the whole form, not per tab. The value applied is the
-            ' opposite of the last rotate on any tab, not of this grid's own Transposed state.
+            ' SwapChk is one flag for the whole form, so it first takes this grid's own Transposed
+            ' state and the value applied is its opposite.
+            SwapChk = CType(Cgrid.View, ContourComponents.OLAP.ContourView).Transposed
             If SwapChk = False Then
                 SwapChk = True
             ElseIf SwapChk = True Then
@@ -119,7 +120,9 @@ Public Class frmInformes
         Else
             Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
 
-            ' JustChk is shared by all tabs in the same way as SwapChk.
+            ' JustChk is shared by all tabs in the same way as SwapChk, so it first takes this grid's
+            ' own WordWrap.
+            JustChk = Cgrid.WordWrap
             If JustChk = False Then
                 JustChk = True
             ElseIf JustChk = True Then
@@ -240,6 +243,9 @@ Public Class frmInformes
         End Select
 
         Tab = FatTabCnt.SelectedItem
+        If Tab.Caption = "Help" Then
+            Exit Sub
+        End If
         Dim Cgrid As ContourGrid
         Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
         ' TipoGraph is set only for idGraf 1 to 3, and tipoRadio (1 radius, 2 area, 3 volume) only
@@ -280,8 +286,10 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
 
         Else
-            ExportCube(3, 0, False, "")
-            MessageBox.Show("Proceso de exportación completado." _
+            Dim archivo As String = ""
+            ' archivo stays empty when the export is cancelled or fails.
+            ExportCube(3, 0, False, archivo)
+            If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
             , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -291,8 +299,9 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
 
         Else
-            ExportCube(2, 0, False, "")
-            MessageBox.Show("Proceso de exportación completado." _
+            Dim archivo As String = ""
+            ExportCube(2, 0, False, archivo)
+            If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
             , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -465,8 +474,9 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
 
         Else
-            ExportCube(1, 1, True, "")
-            MessageBox.Show("Proceso de exportación completado." _
+            Dim archivo As String = ""
+            ExportCube(1, 1, True, archivo)
+            If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
         , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -500,8 +510,9 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
 
         Else
-            ExportCube(6, 2, False, "")
-            MessageBox.Show("Proceso de exportación completado." _
+            Dim archivo As String = ""
+            ExportCube(6, 2, False, archivo)
+            If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
        , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -546,6 +557,9 @@ Public Class frmInformes
 
     Private Sub BtnEmailCube_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles BtnEmailCube.ItemClick
         Tab = FatTabCnt.SelectedItem
+        If Tab.Caption = "Help" Then
+            Exit Sub
+        End If
         Dim Cgrid As ContourGrid
         Dim archivo As String = ""
         Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
@@ -564,6 +578,9 @@ Public Class frmInformes
             PerformStep("Guardando informe...")
             MicroCube.SaveCube(CType(Cgrid.View, ContourView).Cube, fileNameToSave)
             archivo = fileNameToSave
+        Else
+            ' A cancelled save sends nothing.
+            Exit Sub
         End If
 
         PerformStep("Abriendo aplicación de email...")
@@ -576,6 +593,10 @@ Public Class frmInformes
         ' same as for "Exportar con formato".
         Dim archivo As String = "fileExcelOutlook"
 
+        Tab = FatTabCnt.SelectedItem
+        If Tab.Caption = "Help" Then
+            Exit Sub
+        End If
         MostrarProgressBar("Email", "Guardando informe...", 2)
         PerformStep("Guardando informe...")
         ExportCube(1, 1, True, archivo)
@@ -593,6 +614,7 @@ Public Class frmInformes
     Private Sub BtnAbrirFormato_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles BtnAbrirFormato.ItemClick
         Dim ContourFile As String = ""
         Dim Opcion As New OpenFileDialog
+        Dim CgridQuitada As ContourGrid = Nothing
 
         Try
             Tab = FatTabCnt.SelectedItem
@@ -621,8 +643,10 @@ Public Class frmInformes
                 Cursor.Current = Cursors.WaitCursor
                 ContourFile = Opcion.FileName
                 ' The grid is removed from the tab before the format file is loaded. The
-                ' replacement is added back only after it is bound and activated.
+                ' replacement is added back only after it is bound and activated; if the load
+                ' fails, the removed grid goes back to the tab.
                 Tab.Controls.Remove(Cgrid)
+                CgridQuitada = Cgrid
                 Dim PicturedCube As MicroCube = MicroCube.LoadMetadata(ContourFile, ContourComponents.OLAP.CubeLoadSaveMode.All)
 
                 ' The new grid is the client of the first view of the first slice in the loaded
@@ -639,6 +663,10 @@ Public Class frmInformes
                 Cursor.Current = Cursors.Default
             End If
         Catch ex As Exception
+            If CgridQuitada IsNot Nothing AndAlso Tab.Controls.Count = 0 Then
+                Tab.Controls.Add(CgridQuitada)
+            End If
+            Cursor.Current = Cursors.Default
             MessageBox.Show("Error Number:  " & Err.Number & vbCrLf & vbCrLf _
               & "Description:     " & Err.Description _
               & vbCrLf & vbCrLf _
@@ -776,14 +804,18 @@ Public Class frmInformes
         If Tab.Caption = "Help" Then
 
         Else
-            ExportCube(1, 0, True, "")
-            MessageBox.Show("Proceso de exportación completado." _
+            Dim archivo As String = ""
+            ExportCube(1, 0, True, archivo)
+            If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
         , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
 
     Private Sub BtnFilters_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles BtnFilters.ItemClick
         Tab = FatTabCnt.SelectedItem
+        If Tab.Caption = "Help" Then
+            Exit Sub
+        End If
 
         Dim Cgrid As ContourGrid
         Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
@@ -865,10 +897,10 @@ Public Class frmInformes
                 'Obtenemos la ruta del ejecutable que está ejecutándose en este momento
                 'y la comparamos con la guardada en el registro.
                 sValue3 = ""
-                ' ExecutablePath is written only when absent, so it keeps the first path ever
-                ' seen. The _BEFORE_VERSION setting below is the one that is overwritten.
+                ' ExecutablePath is rewritten whenever it differs from the running path, so it
+                ' holds this executable. The _BEFORE_VERSION setting below keeps the previous one.
                 sValue3 = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
-                If sValue3 = "NO EXISTE" Then
+                If sValue3 <> Application.ExecutablePath Then
                     SaveSetting("Visualizer", "Entorno", "ExecutablePath", Application.ExecutablePath)
                     sValue3 = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
                 End If
@@ -881,7 +913,7 @@ Public Class frmInformes
                 'si el ejecutable en ejecución es distinto al último que se guardó.
                 'Significa que hay una nueva versión del ejecutable.
                 If sValue3 <> sValue4 Then
-                    ' Reached only when the two stored paths differ. The previous path is
+                    ' Reached when the running path differs from the previous one. The previous path is
                     ' overwritten first, so the next start sees both equal and does not repeat
                     ' this move.
                     SaveSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", Application.ExecutablePath)
@@ -912,11 +944,11 @@ Public Class frmInformes
                             ' lookup below throws, the empty Catch swallows it, and the cube still
                             ' opens further down.
                             Dim registro As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", True)
-                            ' The executable path recorded on first run is the value name here;
-                            ' "NO HAY" is returned when this executable has no entry yet.
+                            ' The running executable's path is the value name here; "NO HAY" is
+                            ' returned when this executable has no entry yet.
                             Dim sWin As String = CStr(registro.GetValue(sValue3, "NO HAY"))
 
-                            If sWin <> "SI" Then
+                            If sWin <> sWinV Then
                                 CambiarClave(sValue3, sWinV, True)
                                 SaveSetting("Visualizer", "Entorno", "ModoCompatibilidad", "SI")
                                 ' End stops the process at once, so the FormClosing handler added

@@ -136,7 +136,8 @@ Public Class PruebasCubo
 
     <Fact>
     Public Sub GuardarYCargarFormato()
-        Dim Ruta = IO.Path.Combine(Carpeta(), "girado.cmtd")
+        Dim Ruta = IO.Path.Combine(Carpeta(), "girado.cmtd"), Roto = IO.Path.Combine(Carpeta(), "roto.cmtd")
+        File.WriteAllText(Roto, "")
         EnUI(Sub()
                  AbrirMuestra()
                  Dim f = Informes(), Antes = Rejilla()
@@ -148,8 +149,13 @@ Public Class PruebasCubo
                  Assert.NotSame(Antes, Rejilla())
                  Assert.Equal(Esperado(I, {Z, C}, {H}), Mapa(I))
                  Assert.DoesNotContain("<Row>", File.ReadAllText(Ruta))
+                 ' Un formato que no encaja deja la rejilla de antes en su pestaña.
+                 Dim Cargada = Rejilla()
+                 f.BtnAbrirFormato.PerformClick()
+                 Assert.StartsWith("Error Number", Assert.Single(Mensajes))
+                 Assert.Same(Cargada, Rejilla())
                  f.Close()
-             End Sub, Ruta, Ruta)
+             End Sub, Ruta, Ruta, Roto)
     End Sub
 
     <Fact>
@@ -161,6 +167,8 @@ Public Class PruebasCubo
                  f.BtnHtml.PerformClick()
                  f.BtnWord.PerformClick()
                  f.Btnpdf.PerformClick()
+                 ' Sin respuesta el diálogo de guardar se cancela: no hay aviso de exportación completada.
+                 f.BtnHtml.PerformClick()
                  Assert.Equal(Enumerable.Repeat("Proceso de exportación completado.", 3), Mensajes)
                  f.Close()
              End Sub, Html, "OK", Doc, "OK", Pdf, "OK")

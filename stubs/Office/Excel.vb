@@ -14,7 +14,7 @@ Namespace Microsoft.Office.Interop.Excel
     <System.Runtime.InteropServices.ProgId("Excel.Application")>
     Public Class Application
         Private vis As Boolean
-        Friend Active As Workbook
+        Friend Active As Workbook, Salido As Boolean ' tras Quit la instancia ya no existe
         Public Property DisplayAlerts As Boolean = True
         Public Property UserControl As Boolean
         Public ReadOnly Property Workbooks As Workbooks
@@ -64,6 +64,7 @@ Namespace Microsoft.Office.Interop.Excel
             Workbooks.L.Clear()
             Active = Nothing
             vis = False
+            Salido = True
         End Sub
     End Class
 
@@ -83,6 +84,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Function Add() As Workbook
+            Vivo()
             n += 1
             Dim b As New Workbook(App, "Book" & n)
             For i = 1 To 3
@@ -92,6 +94,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Function Open(Filename As Object) As Workbook
+            Vivo()
             Dim f As String = Filename, inv = Globalization.CultureInfo.InvariantCulture
             Dim b As New Workbook(App, IO.Path.GetFileName(f)), x As New XmlDocument, r, c As Integer
             Try
@@ -136,6 +139,17 @@ Namespace Microsoft.Office.Interop.Excel
             End If
             Return Put(b)
         End Function
+
+        ' Cierra todos los libros; la instancia sigue abierta.
+        Public Sub Close()
+            L.Clear()
+            App.Active = Nothing
+        End Sub
+
+        ' Una instancia que ya salió (Quit) rechaza las llamadas, como el servidor de Excel.
+        Private Sub Vivo()
+            If App.Salido Then Throw New System.Runtime.InteropServices.COMException("El servidor RPC no está disponible.")
+        End Sub
 
         Private Function Put(b As Workbook) As Workbook
             L.Add(b)
