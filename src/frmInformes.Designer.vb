@@ -109,13 +109,13 @@ Partial Class frmInformes
         Me.BtnInf = New DevExpress.XtraBars.BarButtonItem
         Me.BtnTheme = New DevExpress.XtraBars.BarSubItem
         Me.ThDevStyle = New DevExpress.XtraBars.BarButtonItem
-        Me.ThCaramel = New DevExpress.XtraBars.BarButtonItem
-        Me.ThMoneyTwins = New DevExpress.XtraBars.BarButtonItem
-        Me.Lilian = New DevExpress.XtraBars.BarButtonItem
         Me.ThDevStyleDark = New DevExpress.XtraBars.BarButtonItem
-        Me.ThiMaginary = New DevExpress.XtraBars.BarButtonItem
-        Me.ThBlack = New DevExpress.XtraBars.BarButtonItem
+        Me.ThMetropolis = New DevExpress.XtraBars.BarButtonItem
+        Me.ThVS2010 = New DevExpress.XtraBars.BarButtonItem
+        Me.ThSevenClassic = New DevExpress.XtraBars.BarButtonItem
         Me.ThBlue = New DevExpress.XtraBars.BarButtonItem
+        Me.ThBlack = New DevExpress.XtraBars.BarButtonItem
+        Me.ThSilver = New DevExpress.XtraBars.BarButtonItem
         Me.BtnTelf = New DevExpress.XtraBars.BarButtonItem
         Me.barDockControlTop = New DevExpress.XtraBars.BarDockControl
         Me.barDockControlBottom = New DevExpress.XtraBars.BarDockControl
@@ -150,7 +150,7 @@ Partial Class frmInformes
         Me.BarManager1.DockControls.Add(Me.barDockControlRight)
         Me.BarManager1.Form = Me
         Me.BarManager1.Images = Me.Image24
-        Me.BarManager1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.BtnAbrir, Me.BtnSave, Me.BtnPrint, Me.BtnRotate, Me.BtnCollapse, Me.BtnExpand, Me.BtnOrdenarAbajo, Me.BtnOrdenDer, Me.BtnQuitarOrden, Me.BtnJustificar, Me.BtnFooter, Me.BtnWord, Me.BtnHtml, Me.Btnpdf, Me.BtnInf, Me.BtnHelp, Me.BtnExcel, Me.BtnExportNormal, Me.BtnExportWoFormat, Me.BtnExportPestañas, Me.BtnGraphics, Me.BtnLines, Me.BtnBars, Me.BtnBubbles, Me.BtnRadio, Me.BtnArea, Me.BtnVolume, Me.BtnPies, Me.BtnTelf, Me.BtnEmail, Me.BtnEmailCube, Me.BtnEmailExcel, Me.BtnFormat, Me.BtnGuardarFormato, Me.BtnAbrirFormato, Me.BtnTheme, Me.ThDevStyle, Me.ThCaramel, Me.ThMoneyTwins, Me.Lilian, Me.ThDevStyleDark, Me.ThiMaginary, Me.ThBlack, Me.ThBlue, Me.BtnExportNormalHtml, Me.BtnFilters})
+        Me.BarManager1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.BtnAbrir, Me.BtnSave, Me.BtnPrint, Me.BtnRotate, Me.BtnCollapse, Me.BtnExpand, Me.BtnOrdenarAbajo, Me.BtnOrdenDer, Me.BtnQuitarOrden, Me.BtnJustificar, Me.BtnFooter, Me.BtnWord, Me.BtnHtml, Me.Btnpdf, Me.BtnInf, Me.BtnHelp, Me.BtnExcel, Me.BtnExportNormal, Me.BtnExportWoFormat, Me.BtnExportPestañas, Me.BtnGraphics, Me.BtnLines, Me.BtnBars, Me.BtnBubbles, Me.BtnRadio, Me.BtnArea, Me.BtnVolume, Me.BtnPies, Me.BtnTelf, Me.BtnEmail, Me.BtnEmailCube, Me.BtnEmailExcel, Me.BtnFormat, Me.BtnGuardarFormato, Me.BtnAbrirFormato, Me.BtnTheme, Me.ThDevStyle, Me.ThDevStyleDark, Me.ThMetropolis, Me.ThVS2010, Me.ThSevenClassic, Me.ThBlue, Me.ThBlack, Me.ThSilver, Me.BtnExportNormalHtml, Me.BtnFilters})
         Me.BarManager1.MainMenu = Me.Bar2
         Me.BarManager1.MaxItemId = 52
         '
@@ -483,7 +483,7 @@ Partial Class frmInformes
         Me.BtnTheme.Caption = "Themes"
         Me.BtnTheme.Id = 41
         Me.BtnTheme.ImageIndex = 23
-        Me.BtnTheme.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.ThDevStyle), New DevExpress.XtraBars.LinkPersistInfo(Me.ThCaramel), New DevExpress.XtraBars.LinkPersistInfo(Me.ThMoneyTwins), New DevExpress.XtraBars.LinkPersistInfo(Me.Lilian), New DevExpress.XtraBars.LinkPersistInfo(Me.ThDevStyleDark), New DevExpress.XtraBars.LinkPersistInfo(Me.ThiMaginary), New DevExpress.XtraBars.LinkPersistInfo(Me.ThBlack), New DevExpress.XtraBars.LinkPersistInfo(Me.ThBlue)})
+        Me.BtnTheme.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.ThDevStyle), New DevExpress.XtraBars.LinkPersistInfo(Me.ThDevStyleDark), New DevExpress.XtraBars.LinkPersistInfo(Me.ThMetropolis), New DevExpress.XtraBars.LinkPersistInfo(Me.ThVS2010), New DevExpress.XtraBars.LinkPersistInfo(Me.ThSevenClassic), New DevExpress.XtraBars.LinkPersistInfo(Me.ThBlue), New DevExpress.XtraBars.LinkPersistInfo(Me.ThBlack), New DevExpress.XtraBars.LinkPersistInfo(Me.ThSilver)})
         Me.BtnTheme.Name = "BtnTheme"
         Me.BtnTheme.PaintStyle = DevExpress.XtraBars.BarItemPaintStyle.CaptionInMenu
         ToolTipTitleItem21.Text = "Cambiar el tema" & vbCrLf & "del formulario."
@@ -496,35 +496,35 @@ Partial Class frmInformes
         Me.ThDevStyle.Id = 42
         Me.ThDevStyle.Name = "ThDevStyle"
         '
-        'ThCaramel
-        '
-        Me.ThCaramel.Caption = "DevExpress Dark Style"
-        Me.ThCaramel.Id = 43
-        Me.ThCaramel.Name = "ThCaramel"
-        '
-        'ThMoneyTwins
-        '
-        Me.ThMoneyTwins.Caption = "Metropolis"
-        Me.ThMoneyTwins.Id = 44
-        Me.ThMoneyTwins.Name = "ThMoneyTwins"
-        '
-        'Lilian
-        '
-        Me.Lilian.Caption = "VS2010"
-        Me.Lilian.Id = 45
-        Me.Lilian.Name = "Lilian"
-        '
         'ThDevStyleDark
         '
-        Me.ThDevStyleDark.Caption = "Seven Classic"
-        Me.ThDevStyleDark.Id = 46
+        Me.ThDevStyleDark.Caption = "DevExpress Dark Style"
+        Me.ThDevStyleDark.Id = 43
         Me.ThDevStyleDark.Name = "ThDevStyleDark"
         '
-        'ThiMaginary
+        'ThMetropolis
         '
-        Me.ThiMaginary.Caption = "Office 2010 Blue"
-        Me.ThiMaginary.Id = 47
-        Me.ThiMaginary.Name = "ThiMaginary"
+        Me.ThMetropolis.Caption = "Metropolis"
+        Me.ThMetropolis.Id = 44
+        Me.ThMetropolis.Name = "ThMetropolis"
+        '
+        'ThVS2010
+        '
+        Me.ThVS2010.Caption = "VS2010"
+        Me.ThVS2010.Id = 45
+        Me.ThVS2010.Name = "ThVS2010"
+        '
+        'ThSevenClassic
+        '
+        Me.ThSevenClassic.Caption = "Seven Classic"
+        Me.ThSevenClassic.Id = 46
+        Me.ThSevenClassic.Name = "ThSevenClassic"
+        '
+        'ThBlue
+        '
+        Me.ThBlue.Caption = "Office 2010 Blue"
+        Me.ThBlue.Id = 47
+        Me.ThBlue.Name = "ThBlue"
         '
         'ThBlack
         '
@@ -532,11 +532,11 @@ Partial Class frmInformes
         Me.ThBlack.Id = 48
         Me.ThBlack.Name = "ThBlack"
         '
-        'ThBlue
+        'ThSilver
         '
-        Me.ThBlue.Caption = "Office 2010 Silver"
-        Me.ThBlue.Id = 49
-        Me.ThBlue.Name = "ThBlue"
+        Me.ThSilver.Caption = "Office 2010 Silver"
+        Me.ThSilver.Id = 49
+        Me.ThSilver.Name = "ThSilver"
         '
         'BtnTelf
         '
@@ -684,13 +684,13 @@ Partial Class frmInformes
     Friend WithEvents BtnGuardarFormato As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents BtnTheme As DevExpress.XtraBars.BarSubItem
     Friend WithEvents ThDevStyle As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents ThCaramel As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents ThMoneyTwins As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents Lilian As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents ThDevStyleDark As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents ThiMaginary As DevExpress.XtraBars.BarButtonItem
-    Friend WithEvents ThBlack As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ThMetropolis As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ThVS2010 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ThSevenClassic As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents ThBlue As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ThBlack As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ThSilver As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents BtnExportNormalHtml As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents BtnFilters As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents FaTabStripItem1 As FarsiLibrary.Win.FATabStripItem

@@ -726,9 +726,9 @@ Public Class frmInformes
         SaveSetting("Visualizer", "Inicio", "Tema", MyTema)
     End Sub
 
-    Private Sub Themes_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles ThDevStyle.ItemClick, ThCaramel.ItemClick, _
-        ThMoneyTwins.ItemClick, Lilian.ItemClick, ThDevStyleDark.ItemClick, ThiMaginary.ItemClick, ThBlack.ItemClick, _
-        ThBlue.ItemClick
+    Private Sub Themes_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles ThDevStyle.ItemClick, ThDevStyleDark.ItemClick, _
+        ThMetropolis.ItemClick, ThVS2010.ItemClick, ThSevenClassic.ItemClick, ThBlue.ItemClick, ThBlack.ItemClick, _
+        ThSilver.ItemClick
 
         ' The caption is passed on as the skin name, so each theme caption must be a valid
         ' DevExpress skin name.
@@ -755,7 +755,7 @@ Public Class frmInformes
         Dim j As Integer = 0
 
         ' Index 0 is the fixed dark blue used in CrearCgrid. Index 1, Gr2's fore color, is used
-        ' only under "DevExpress Dark Style". This string must equal the ThCaramel caption.
+        ' only under "DevExpress Dark Style". This string must equal the ThDevStyleDark caption.
         If Tema = "DevExpress Dark Style" Then
             j = 1
         End If

@@ -38,7 +38,7 @@ Public Class PruebasInterfaz
                  ' sobre fondo claro. La rejilla a la vista se repinta en el acto.
                  Dim Repintada As Boolean
                  AddHandler Rejilla().Invalidated, Sub() Repintada = True
-                 For Each t In {f.ThDevStyle, f.ThCaramel, f.ThMoneyTwins, f.Lilian, f.ThDevStyleDark, f.ThiMaginary, f.ThBlack, f.ThBlue}
+                 For Each t In {f.ThDevStyle, f.ThDevStyleDark, f.ThMetropolis, f.ThVS2010, f.ThSevenClassic, f.ThBlue, f.ThBlack, f.ThSilver}
                      Dim Oscuro As Boolean = t.Caption = "DevExpress Dark Style"
                      Repintada = False
                      t.PerformClick()
