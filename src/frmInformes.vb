@@ -29,13 +29,13 @@ Public Class frmInformes
             Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
             ' SwapChk is one flag for the whole form, so it first takes this grid's own Transposed
             ' state and the value applied is its opposite.
-            SwapChk = CType(Cgrid.View, ContourComponents.OLAP.ContourView).Transposed
+            SwapChk = Cgrid.View.Transposed
             If SwapChk = False Then
                 SwapChk = True
             ElseIf SwapChk = True Then
                 SwapChk = False
             End If
-            CType(Cgrid.View, ContourComponents.OLAP.ContourView).Transposed = SwapChk
+            Cgrid.View.Transposed = SwapChk
         End If
     End Sub
 
@@ -46,11 +46,11 @@ Public Class frmInformes
         Else
             Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
             ' An axis with no dimensions is left alone.
-            If CType(Cgrid.View, ContourComponents.OLAP.ContourView).HorizontalAxis.Dims.Count > 0 Then
-                CType(Cgrid.View, ContourComponents.OLAP.ContourView).HorizontalAxis.DrillDownLevel = 0
+            If Cgrid.View.HorizontalAxis.Dims.Count > 0 Then
+                Cgrid.View.HorizontalAxis.DrillDownLevel = 0
             End If
-            If CType(Cgrid.View, ContourComponents.OLAP.ContourView).VerticalAxis.Dims.Count > 0 Then
-                CType(Cgrid.View, ContourComponents.OLAP.ContourView).VerticalAxis.DrillDownLevel = 0
+            If Cgrid.View.VerticalAxis.Dims.Count > 0 Then
+                Cgrid.View.VerticalAxis.DrillDownLevel = 0
             End If
         End If
     End Sub
@@ -64,8 +64,8 @@ Public Class frmInformes
 
             ' Levels run from 0 to Width - 1, so an axis of width 3 is drilled to level 2, its
             ' deepest.
-            CType(Cgrid.View, ContourComponents.OLAP.ContourView).HorizontalAxis.DrillDownLevel = CType(Cgrid.View, ContourComponents.OLAP.ContourView).HorizontalAxis.Width - 1
-            CType(Cgrid.View, ContourComponents.OLAP.ContourView).VerticalAxis.DrillDownLevel = CType(Cgrid.View, ContourComponents.OLAP.ContourView).VerticalAxis.Width - 1
+            Cgrid.View.HorizontalAxis.DrillDownLevel = Cgrid.View.HorizontalAxis.Width - 1
+            Cgrid.View.VerticalAxis.DrillDownLevel = Cgrid.View.VerticalAxis.Width - 1
 
         End If
     End Sub
@@ -108,8 +108,8 @@ Public Class frmInformes
         Else
             Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
 
-            CType(Cgrid.View, ContourComponents.OLAP.ContourView).CancelFactSorting(ContourComponents.OLAP.DimAxis.VerticalAxis)
-            CType(Cgrid.View, ContourComponents.OLAP.ContourView).CancelFactSorting(ContourComponents.OLAP.DimAxis.HorizontalAxis)
+            Cgrid.View.CancelFactSorting(ContourComponents.OLAP.DimAxis.VerticalAxis)
+            Cgrid.View.CancelFactSorting(ContourComponents.OLAP.DimAxis.HorizontalAxis)
         End If
     End Sub
 
@@ -175,7 +175,7 @@ Public Class frmInformes
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 Try
                     ' Only the cube of this tab's view is saved.
-                    MicroCube.SaveCube(CType(Cgrid.View, ContourView).Cube, fileNameToSave)
+                    MicroCube.SaveCube(Cgrid.View.Cube, fileNameToSave)
 
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "PELRAVEL Visualizer")
@@ -522,7 +522,7 @@ Public Class frmInformes
 
         ' An existing Help tab is reselected instead of opening a second one.
         For i As Integer = 0 To FatTabCnt.Items.VisibleCount - 1
-            Ti = CType(FatTabCnt.Items.Item(i), FarsiLibrary.Win.FATabStripItem)
+            Ti = FatTabCnt.Items.Item(i)
             If Ti.Caption = "Help" Then
                 FatTabCnt.SelectedItem = Ti
                 Ti.Select()
@@ -576,7 +576,7 @@ Public Class frmInformes
             ' The 2 matches the two PerformStep calls that follow.
             MostrarProgressBar("Email", "Guardando informe...", 2)
             PerformStep("Guardando informe...")
-            MicroCube.SaveCube(CType(Cgrid.View, ContourView).Cube, fileNameToSave)
+            MicroCube.SaveCube(Cgrid.View.Cube, fileNameToSave)
             archivo = fileNameToSave
         Else
             ' A cancelled save sends nothing.
@@ -655,10 +655,10 @@ Public Class frmInformes
 
                 ' The data is bound to this tab's Tag, so the format supplies the layout and the
                 ' tab supplies the data.
-                CType(Cgrid.View, ContourComponents.OLAP.ContourView).Cube.SetDataBinding(Nothing, Tab.Tag)
+                Cgrid.View.Cube.SetDataBinding(Nothing, Tab.Tag)
 
                 Cgrid.Dock = DockStyle.Fill
-                CType(Cgrid.View, ContourComponents.OLAP.ContourView).Active = True
+                Cgrid.View.Active = True
                 Tab.Controls.Add(Cgrid)
                 Cursor.Current = Cursors.Default
             End If
@@ -700,7 +700,7 @@ Public Class frmInformes
             Dim SRes As DialogResult = saveFile.ShowDialog()
             If SRes = Windows.Forms.DialogResult.OK Then
                 NombreFichero = saveFile.FileName
-                MicroCube.SaveMetadata(CType(Cgrid.View, ContourView).Cube, NombreFichero, CubeLoadSaveMode.All)
+                MicroCube.SaveMetadata(Cgrid.View.Cube, NombreFichero, CubeLoadSaveMode.All)
 
             End If
 
@@ -736,7 +736,7 @@ Public Class frmInformes
         'todos los cubos.
         Dim Ti As FATabStripItem
         For i As Integer = 0 To FatTabCnt.Items.VisibleCount - 1
-            Ti = CType(FatTabCnt.Items.Item(i), FarsiLibrary.Win.FATabStripItem)
+            Ti = FatTabCnt.Items.Item(i)
             ' Help tabs hold no ContourGrid and are skipped.
             If Ti.Caption <> "Help" Then
                 AplicarTemaAlCubo(CType(Ti.Controls.Item(0), ContourGrid), Ti)
@@ -821,8 +821,8 @@ Public Class frmInformes
         Cgrid = CType(Tab.Controls.Item(0), ContourGrid)
 
         ' The dimension filter of the first slice is cleared, then Apply is called.
-        CType(Cgrid.View, ContourView).Cube.Slices(0).DimensionsFilter.Reset()
-        CType(Cgrid.View, ContourView).Cube.Slices(0).DimensionsFilter.Apply()
+        Cgrid.View.Cube.Slices(0).DimensionsFilter.Reset()
+        Cgrid.View.Cube.Slices(0).DimensionsFilter.Apply()
 
     End Sub
 #End Region
@@ -954,7 +954,7 @@ Public Class frmInformes
                                 ' End stops the process at once, so the FormClosing handler added
                                 ' in New and the form's Dispose do not run. The user must start
                                 ' the program again under the layer just written.
-                                Dim a As Object = MsgBox("La aplicación se ha puesto en modo compatibilidad, la aplicación se cerrará")
+                                MsgBox("La aplicación se ha puesto en modo compatibilidad, la aplicación se cerrará")
                                 'Salirse de la aplicación automáticamente
                                 End
                             End If

@@ -6,9 +6,7 @@ Public Class frmPass
 
     Private Sub frmPass_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Dim sAppPath As String = ""
             SaveSetting("Visualizer", "Entorno", "ExecutablePath", Application.ExecutablePath)
-            sAppPath = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
             Me.Show()
             TxtVersion.Text = "Ver. " & Application.ProductVersion
             TxPuesto.Text = KeySeed
