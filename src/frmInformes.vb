@@ -263,7 +263,7 @@ Public Class frmInformes
     End Sub
 
 
-    Private Sub BtnCubeFiltros_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnFooter.ItemClick
+    Private Sub BtnCubePiePagina_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnFooter.ItemClick
         Tab = FatTabCnt.SelectedItem
         Dim Cgrid As ContourGrid
         If Tab.Caption = "Help" Then
@@ -647,11 +647,11 @@ Public Class frmInformes
                 ' fails, the removed grid goes back to the tab.
                 Tab.Controls.Remove(Cgrid)
                 CgridQuitada = Cgrid
-                Dim PicturedCube As MicroCube = MicroCube.LoadMetadata(ContourFile, ContourComponents.OLAP.CubeLoadSaveMode.All)
+                Dim CuboFormato As MicroCube = MicroCube.LoadMetadata(ContourFile, ContourComponents.OLAP.CubeLoadSaveMode.All)
 
                 ' The new grid is the client of the first view of the first slice in the loaded
                 ' metadata.
-                Cgrid = CType(CType(PicturedCube.Cube.Slices(0).Views(0), GridView).Client, ContourGrid)
+                Cgrid = CType(CType(CuboFormato.Cube.Slices(0).Views(0), GridView).Client, ContourGrid)
 
                 ' The data is bound to this tab's Tag, so the format supplies the layout and the
                 ' tab supplies the data.
@@ -832,12 +832,12 @@ Public Class frmInformes
     ''' Runs the one-time compatibility setup, then opens the cube saved in FicheroCubo.
     ''' </summary>
     Private Sub frmInformes_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sValue As String
-        Dim sValue2 As String
-        Dim sValue3 As String
-        Dim sValue4 As String
-        Dim sValue5 As String
-        Dim sValue6 As String
+        Dim sFicheroCubo As String
+        Dim sComprobacionInicial As String
+        Dim sExecutablePath As String
+        Dim sExecutablePathAnterior As String
+        Dim sUltimoError As String
+        Dim sModoCompatibilidad As String
         ' Every failure in Load is swallowed. The form then stays with its buttons disabled and no
         ' cube open.
         Try
@@ -850,91 +850,91 @@ Public Class frmInformes
             Dim sWinV As String = "WINXPSP3"
 
             'Cargamos el setting con el fichero del cubo.
-            sValue = ""
+            sFicheroCubo = ""
             ' GetSetting and SaveSetting use the VB program-settings area of the current user's
             ' registry. "NO EXISTE" is the sentinel for a setting never written. Each setting is
             ' created on first run and read back, so the variable holds the stored value.
-            sValue = GetSetting("Visualizer", "Entorno", "FicheroCubo", "NO EXISTE")
-            If sValue = "NO EXISTE" Then
+            sFicheroCubo = GetSetting("Visualizer", "Entorno", "FicheroCubo", "NO EXISTE")
+            If sFicheroCubo = "NO EXISTE" Then
                 SaveSetting("Visualizer", "Entorno", "FicheroCubo", "")
-                sValue = GetSetting("Visualizer", "Entorno", "FicheroCubo", "NO EXISTE")
+                sFicheroCubo = GetSetting("Visualizer", "Entorno", "FicheroCubo", "NO EXISTE")
             End If
             'Esta comprobación nos sirve únicamente para
             'no realizar las comprobaciones de compatibilidad de sistemas operativos más de una vez.
-            sValue2 = ""
+            sComprobacionInicial = ""
             ' The compatibility checks run only while this setting is "SI". On first run it is
             ' created as "SI".
-            sValue2 = GetSetting("Visualizer", "Entorno", "ComprobacionInicial", "NO EXISTE")
-            If sValue2 = "NO EXISTE" Then
+            sComprobacionInicial = GetSetting("Visualizer", "Entorno", "ComprobacionInicial", "NO EXISTE")
+            If sComprobacionInicial = "NO EXISTE" Then
                 SaveSetting("Visualizer", "Entorno", "ComprobacionInicial", "SI")
-                sValue2 = GetSetting("Visualizer", "Entorno", "ComprobacionInicial", "NO EXISTE")
+                sComprobacionInicial = GetSetting("Visualizer", "Entorno", "ComprobacionInicial", "NO EXISTE")
             End If
             ' When the setting holds anything other than "SI", every branch below is skipped,
             ' including opening the saved cube.
-            If sValue2 = "SI" Then
+            If sComprobacionInicial = "SI" Then
 
 
                 'Guardamos si el último pantallazo se ha cerrado correctamente.
-                sValue5 = ""
+                sUltimoError = ""
                 ' On first run UltimoError is created as "SI", which routes that run through the
                 ' compatibility test.
-                sValue5 = GetSetting("Visualizer", "Entorno", "UltimoError", "NO EXISTE")
-                If sValue5 = "NO EXISTE" Then
+                sUltimoError = GetSetting("Visualizer", "Entorno", "UltimoError", "NO EXISTE")
+                If sUltimoError = "NO EXISTE" Then
                     SaveSetting("Visualizer", "Entorno", "UltimoError", "SI")
-                    sValue5 = GetSetting("Visualizer", "Entorno", "UltimoError", "NO EXISTE")
+                    sUltimoError = GetSetting("Visualizer", "Entorno", "UltimoError", "NO EXISTE")
                 End If
 
                 'Guardamos si el modo compatibilidad está puesto.
-                sValue6 = ""
+                sModoCompatibilidad = ""
                 ' ModoCompatibilidad starts as "NO" and becomes "SI" only after a layer value has
                 ' been written.
-                sValue6 = GetSetting("Visualizer", "Entorno", "ModoCompatibilidad", "NO EXISTE")
-                If sValue6 = "NO EXISTE" Then
+                sModoCompatibilidad = GetSetting("Visualizer", "Entorno", "ModoCompatibilidad", "NO EXISTE")
+                If sModoCompatibilidad = "NO EXISTE" Then
                     SaveSetting("Visualizer", "Entorno", "ModoCompatibilidad", "NO")
-                    sValue6 = GetSetting("Visualizer", "Entorno", "ModoCompatibilidad", "NO EXISTE")
+                    sModoCompatibilidad = GetSetting("Visualizer", "Entorno", "ModoCompatibilidad", "NO EXISTE")
                 End If
 
                 'Obtenemos la ruta del ejecutable que está ejecutándose en este momento
                 'y la comparamos con la guardada en el registro.
-                sValue3 = ""
+                sExecutablePath = ""
                 ' ExecutablePath is rewritten whenever it differs from the running path, so it
                 ' holds this executable. The _BEFORE_VERSION setting below keeps the previous one.
-                sValue3 = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
-                If sValue3 <> Application.ExecutablePath Then
+                sExecutablePath = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
+                If sExecutablePath <> Application.ExecutablePath Then
                     SaveSetting("Visualizer", "Entorno", "ExecutablePath", Application.ExecutablePath)
-                    sValue3 = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
+                    sExecutablePath = GetSetting("Visualizer", "Entorno", "ExecutablePath", "NO EXISTE")
                 End If
-                sValue4 = ""
-                sValue4 = GetSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", "NO EXISTE")
-                If sValue4 = "NO EXISTE" Then
+                sExecutablePathAnterior = ""
+                sExecutablePathAnterior = GetSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", "NO EXISTE")
+                If sExecutablePathAnterior = "NO EXISTE" Then
                     SaveSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", Application.ExecutablePath)
-                    sValue4 = GetSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", "NO EXISTE")
+                    sExecutablePathAnterior = GetSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", "NO EXISTE")
                 End If
                 'si el ejecutable en ejecución es distinto al último que se guardó.
                 'Significa que hay una nueva versión del ejecutable.
-                If sValue3 <> sValue4 Then
+                If sExecutablePath <> sExecutablePathAnterior Then
                     ' Reached when the running path differs from the previous one. The previous path is
                     ' overwritten first, so the next start sees both equal and does not repeat
                     ' this move.
                     SaveSetting("Visualizer", "Entorno", "ExecutablePath_BEFORE_VERSION", Application.ExecutablePath)
-                    If sValue6 = "SI" Then
+                    If sModoCompatibilidad = "SI" Then
                         ' The old entry is deleted before the new one is written, and only while
                         ' compatibility mode is known to be on. With mode "NO" nothing is moved.
-                        CambiarClave(sValue4, sWinV, False)
-                        CambiarClave(sValue3, sWinV, True)
+                        CambiarClave(sExecutablePathAnterior, sWinV, False)
+                        CambiarClave(sExecutablePath, sWinV, True)
                         SaveSetting("Visualizer", "Entorno", "ModoCompatibilidad", "SI")
                     End If
                 End If
 
                 'Si el último pantallazo se cerró correctamente
                 '(No quedó abierto por alguna excepción inesperada).
-                If sValue5 = "SI" Then
+                If sUltimoError = "SI" Then
                     'Si se sabe que está en modo compatibilidad no hacemos más comprobaciones.
                     'Abrimos el cubo automáticamente.
-                    If sValue6 = "SI" Then
+                    If sModoCompatibilidad = "SI" Then
                         ' Compatibility mode is already known, so no registry test is made and the
                         ' saved cube opens directly.
-                        AbrirCubo(sValue, "", True)
+                        AbrirCubo(sFicheroCubo, "", True)
 
                     Else
                         'En caso de que no se haya conocido aún el modo compatibilidad.
@@ -946,10 +946,10 @@ Public Class frmInformes
                             Dim registro As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers", True)
                             ' The running executable's path is the value name here; "NO HAY" is
                             ' returned when this executable has no entry yet.
-                            Dim sWin As String = CStr(registro.GetValue(sValue3, "NO HAY"))
+                            Dim sWin As String = CStr(registro.GetValue(sExecutablePath, "NO HAY"))
 
                             If sWin <> sWinV Then
-                                CambiarClave(sValue3, sWinV, True)
+                                CambiarClave(sExecutablePath, sWinV, True)
                                 SaveSetting("Visualizer", "Entorno", "ModoCompatibilidad", "SI")
                                 ' End stops the process at once, so the FormClosing handler added
                                 ' in New and the form's Dispose do not run. The user must start
@@ -964,13 +964,13 @@ Public Class frmInformes
 
 
                         'Abrimos el cubo
-                        AbrirCubo(sValue, "", True)
+                        AbrirCubo(sFicheroCubo, "", True)
                     End If
 
                 Else
                     'Si quedó abierto por cualquier motivo, no realizamos más comprobaciones.
                     'Procedemos abrir el cubo automáticamente.
-                    AbrirCubo(sValue, "", True)
+                    AbrirCubo(sFicheroCubo, "", True)
                 End If
 
             End If
