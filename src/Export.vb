@@ -29,7 +29,7 @@ Public Module Export
     Public Tab As FarsiLibrary.Win.FATabStripItem
 
     Public Function OpenCommDlg(Optional ByVal Ruta As String = "", _
-      Optional ByVal vartemp As Integer = 0) As String
+      Optional ByVal TipoFichero As Integer = 0) As String
         ' Create variables
         Dim ofdOpen As New System.Windows.Forms.OpenFileDialog()
         Dim myStream As System.IO.Stream = Nothing
@@ -41,22 +41,22 @@ Public Module Export
         ofdOpen.InitialDirectory = init
         ' Limit the types of files that will be selected
         Dim strpattern = ""
-        If vartemp = 1 Then ' excel
+        If TipoFichero = 1 Then ' excel
             strpattern = "Excel files (*.xls)|*.xls"
         End If
-        If vartemp = 2 Then ' Word
+        If TipoFichero = 2 Then ' Word
             strpattern = "Word files (*.doc)|*.doc"
         End If
-        If vartemp = 3 Then ' html
+        If TipoFichero = 3 Then ' html
             strpattern = "Html files (*.html)|*.html"
         End If
-        If vartemp = 4 Then ' Cubo files (*.cube)|*.cube
+        If TipoFichero = 4 Then ' Cubo files (*.cube)|*.cube
             strpattern = "Cube files (*.cube)|*.cube"
         End If
-        If vartemp = 5 Then ' Format Cubo files (*.cmtd)|*.cmtd
+        If TipoFichero = 5 Then ' Format Cubo files (*.cmtd)|*.cmtd
             strpattern = "Format Cube files (*.cmtd)|*.cmtd"
         End If
-        If vartemp = 6 Then ' "PDF files (*.pdf)|*.pdf"
+        If TipoFichero = 6 Then ' "PDF files (*.pdf)|*.pdf"
             strpattern = "PDF files (*.pdf)|*.pdf"
         End If
         ofdOpen.Filter = strpattern
@@ -86,26 +86,26 @@ Public Module Export
     End Function
 
     Public Function SaveCommDlg(Optional ByVal Ruta As String = "", _
-     Optional ByVal vartemp As Integer = 0) As String
+     Optional ByVal TipoFichero As Integer = 0) As String
         Dim sfd As New SaveFileDialog()
         Dim myStream As System.IO.Stream
         Dim strpattern = ""
-        If vartemp = 1 Then ' excel
+        If TipoFichero = 1 Then ' excel
             strpattern = "Excel files (*.xls)|*.xls"
         End If
-        If vartemp = 2 Then ' Word
+        If TipoFichero = 2 Then ' Word
             strpattern = "Word files (*.doc)|*.doc"
         End If
-        If vartemp = 3 Then ' html
+        If TipoFichero = 3 Then ' html
             strpattern = "Html files (*.html)|*.html"
         End If
-        If vartemp = 4 Then ' Cubo files (*.cube)|*.cube
+        If TipoFichero = 4 Then ' Cubo files (*.cube)|*.cube
             strpattern = "Cube files (*.cube)|*.cube"
         End If
-        If vartemp = 5 Then ' Format Cubo files (*.cmtd)|*.cmtd
+        If TipoFichero = 5 Then ' Format Cubo files (*.cmtd)|*.cmtd
             strpattern = "Format Cube files (*.cmtd)|*.cmtd"
         End If
-        If vartemp = 6 Then ' "PDF files (*.pdf)|*.pdf"
+        If TipoFichero = 6 Then ' "PDF files (*.pdf)|*.pdf"
             strpattern = "PDF files (*.pdf)|*.pdf"
         End If
         sfd.Filter = strpattern
@@ -123,9 +123,9 @@ Public Module Export
         End If
     End Function
 
-    Public Sub ExportCube(ByVal varTempOpenDLg As Integer, ByVal FileFormat As GridExportFormat, Optional ByVal IsExcel As Boolean = False, Optional ByRef Sarchivo As String = "")
+    Public Sub ExportCube(ByVal TipoFichero As Integer, ByVal FileFormat As GridExportFormat, Optional ByVal IsExcel As Boolean = False, Optional ByRef Sarchivo As String = "")
 
-        Dim MyFilePictures As String
+        Dim MyFileName As String
         Dim savelang As System.Globalization.CultureInfo
         savelang = System.Threading.Thread.CurrentThread.CurrentCulture
         ' Number and date formatting during the export uses en-US. The Finally block restores the
@@ -170,9 +170,9 @@ Public Module Export
                 End If
             End If
 
-            MyFilePictures = SaveCommDlg(My.Computer.FileSystem.SpecialDirectories.MyDocuments, varTempOpenDLg)
+            MyFileName = SaveCommDlg(My.Computer.FileSystem.SpecialDirectories.MyDocuments, TipoFichero)
 
-            If MyFilePictures = "" Then
+            If MyFileName = "" Then
                 Exit Sub
             End If
 
@@ -182,20 +182,20 @@ Public Module Export
 
             ' The PDF report class is used only when the format is PDF and dialog type 6 was
             ' requested. Every other combination goes through grd.Report.
-            If FileFormat = GridExportFormat.PDF And varTempOpenDLg = 6 Then
+            If FileFormat = GridExportFormat.PDF And TipoFichero = 6 Then
                 Dim pdf As New ContourPDFReport
 
                 pdf.Grid = grd
-                pdf.Export(MyFilePictures)
+                pdf.Export(MyFileName)
             Else
-                grd.Report(MyFilePictures, "", FileFormat)
+                grd.Report(MyFileName, "", FileFormat)
             End If
 
             If IsExcel Then
 
                 Dim ExcelApp As New Excel.Application
                 ExcelApp.Visible = True
-                ExcelApp.Workbooks.Open(MyFilePictures)
+                ExcelApp.Workbooks.Open(MyFileName)
                 ExcelApp.Cells.Select()
                 ExcelApp.Cells.EntireColumn.AutoFit()
 
@@ -232,7 +232,7 @@ Public Module Export
                 ExcelApp.DisplayAlerts = False
                 ' The workbook is saved over the same path in xlExcel7 format. Excel is left
                 ' running and visible for the user.
-                ExcelApp.Workbooks(1).SaveAs(MyFilePictures, Excel.XlFileFormat.xlExcel7, _
+                ExcelApp.Workbooks(1).SaveAs(MyFileName, Excel.XlFileFormat.xlExcel7, _
                   AccessMode:=Excel.XlSaveAsAccessMode.xlNoChange)
                 ExcelApp.DisplayAlerts = True
 
@@ -250,7 +250,7 @@ Public Module Export
 
         ' Sarchivo is set only after a successful export. If the user cancels, answers No, or the
         ' export throws, it keeps the value the caller passed in.
-        Sarchivo = MyFilePictures
+        Sarchivo = MyFileName
     End Sub
     Public Sub Espera(ByVal Segundos As Single)
         Dim sngInicio As New Stopwatch
@@ -270,8 +270,8 @@ Public Module Export
         Dim mydim As CubeDim = Nothing
         Dim cont1 As Integer
         Dim savelang As System.Globalization.CultureInfo
-        Dim ArrayStrings() As String
-        Dim ArrayStrings2() As String
+        Dim NombresHojas() As String
+        Dim ValoresFiltro() As String
         savelang = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
@@ -295,8 +295,8 @@ Public Module Export
                 Exit Sub
             End If
             mydim = grd.View.Dims(strDimField).CubeDim
-            ReDim ArrayStrings(mydim.Values.Count)
-            ReDim ArrayStrings2(mydim.Values.Count)
+            ReDim NombresHojas(mydim.Values.Count)
+            ReDim ValoresFiltro(mydim.Values.Count)
             ' Index 0 is a sheet named after the filter dimension and exported with the current
             ' filter. Indexes 1..Count map to Values(cont1 - 1). For example, 3 values give 4
             ' entries and 4 sheets, which is why both arrays are sized Count rather than Count -
@@ -304,13 +304,13 @@ Public Module Export
             For cont1 = 0 To mydim.Values.Count
                 If cont1 = 0 Then
                     ' The sanitized text drops \ / : ? " < > | *, because it becomes both a
-                    ' temporary file name and a sheet name. ArrayStrings2 keeps the raw value,
+                    ' temporary file name and a sheet name. ValoresFiltro keeps the raw value,
                     ' which is needed for FilterValue.
-                    ArrayStrings(cont1) = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(strDimField, "\", ""), "/", ""), ":", ""), "?", ""), """", ""), "<", ""), ">", ""), "|", ""), "*", "")
-                    ArrayStrings2(cont1) = strDimField
+                    NombresHojas(cont1) = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(strDimField, "\", ""), "/", ""), ":", ""), "?", ""), """", ""), "<", ""), ">", ""), "|", ""), "*", "")
+                    ValoresFiltro(cont1) = strDimField
                 Else
-                    ArrayStrings(cont1) = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(mydim.Values(cont1 - 1).ToString, "\", ""), "/", ""), ":", ""), "?", ""), """", ""), "<", ""), ">", ""), "|", ""), "*", "")
-                    ArrayStrings2(cont1) = mydim.Values(cont1 - 1).ToString
+                    NombresHojas(cont1) = Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(Replace(mydim.Values(cont1 - 1).ToString, "\", ""), "/", ""), ":", ""), "?", ""), """", ""), "<", ""), ">", ""), "|", ""), "*", "")
+                    ValoresFiltro(cont1) = mydim.Values(cont1 - 1).ToString
                 End If
             Next
             Dim rp As MsgBoxResult
@@ -368,7 +368,7 @@ Public Module Export
         End Try
 
         Dim objApp As New Excel.Application
-        Dim objWb As New Excel.Application
+        Dim objAppTemporal As New Excel.Application
         Dim rng As Excel.Range
 
         Try
@@ -379,13 +379,13 @@ Public Module Export
                 ' Each sheet waits at least one second, which adds that much per sheet to the
                 ' total export time.
                 Call Espera(1)
-                Call PerformStep("Hoja " & ArrayStrings2(cont1).ToString & " -- " & grd.View.VerticalAxis.Length.ToString & " filas")
+                Call PerformStep("Hoja " & ValoresFiltro(cont1).ToString & " -- " & grd.View.VerticalAxis.Length.ToString & " filas")
                 Application.DoEvents()
                 ' Sheet 0 uses the filter as it stands. Every later sheet first restricts the
                 ' filter dimension to the single value for that sheet.
                 If cont1 > 0 Then
                     grd.View.Cube.Slices(0).Dims(strDimField).DisallowMultipleValues = True
-                    grd.View.Cube.Slices(0).DimensionsFilter.FilterValue(mydim, ArrayStrings2(cont1), False)
+                    grd.View.Cube.Slices(0).DimensionsFilter.FilterValue(mydim, ValoresFiltro(cont1), False)
                     grd.View.Cube.Slices(0).DimensionsFilter.Apply()
                     grd.Footer.UseOnExport = True
                 End If
@@ -393,13 +393,13 @@ Public Module Export
                 ' PathTemp is prefixed directly to the name, so it must end with a path separator.
                 ' Any earlier temporary file with the same name is deleted before Report writes
                 ' it.
-                If My.Computer.FileSystem.FileExists(PathTemp & ArrayStrings(cont1) & ".xls") Then
-                    My.Computer.FileSystem.DeleteFile(PathTemp & ArrayStrings(cont1) & ".xls")
+                If My.Computer.FileSystem.FileExists(PathTemp & NombresHojas(cont1) & ".xls") Then
+                    My.Computer.FileSystem.DeleteFile(PathTemp & NombresHojas(cont1) & ".xls")
                 End If
-                grd.Report(PathTemp & ArrayStrings(cont1) & ".xls", "", GridExportFormat.Excel11)
+                grd.Report(PathTemp & NombresHojas(cont1) & ".xls", "", GridExportFormat.Excel11)
 
 
-                objWb.Workbooks.Open(PathTemp & ArrayStrings(cont1) & ".xls")
+                objAppTemporal.Workbooks.Open(PathTemp & NombresHojas(cont1) & ".xls")
                 ' The target workbook is created once. Nhojas records how many sheets a new
                 ' workbook already has, so new sheets are added only past that count.
                 If cont1 = 0 Then
@@ -408,7 +408,7 @@ Public Module Export
                 End If
                 ' The whole sheet of the temporary workbook travels through the clipboard into the
                 ' target workbook.
-                rng = objWb.Cells
+                rng = objAppTemporal.Cells
                 rng.Copy()
                 ' A missing sheet is added after sheet cont1. For example, with 3 default sheets,
                 ' pass cont1 = 3 adds sheet 4 after sheet 3, and Sheets(4) then receives the
@@ -422,7 +422,7 @@ Public Module Export
                     .paste()
                     ' Excel rejects a sheet name longer than 31 characters or one that duplicates
                     ' an existing sheet. That exception ends the loop through the Catch below.
-                    .name = ArrayStrings(cont1)
+                    .name = NombresHojas(cont1)
                     .cells.entirecolumn.autofit()
                 End With
                 rng = Nothing
@@ -430,11 +430,11 @@ Public Module Export
                 objApp.Range("A1:A1").Select()
                 ' Alerts are turned off so closing the temporary workbook does not prompt. The
                 ' instance stays open for the next sheet and quits after the last one.
-                objWb.DisplayAlerts = False
-                objWb.Workbooks.Close()
+                objAppTemporal.DisplayAlerts = False
+                objAppTemporal.Workbooks.Close()
 
             Next
-            objWb.Application.Quit()
+            objAppTemporal.Application.Quit()
 
             objApp.Sheets(1).select()
             objApp.Visible = True
@@ -445,15 +445,15 @@ Public Module Export
             MessageBox.Show("Erro exportando: " & vbCrLf & ex.Message, "PELRAVEL Visualizer", MessageBoxButtons.OK)
             frmDialog.Close()
             objApp.Visible = True
-            objWb.DisplayAlerts = False
-            objWb.Application.Quit()
+            objAppTemporal.DisplayAlerts = False
+            objAppTemporal.Application.Quit()
         End Try
 
         frmDialog.Close()
 
         rng = Nothing
         objApp = Nothing
-        objWb = Nothing
+        objAppTemporal = Nothing
 
         ' These steps run after both success and failure and reset the filter dimension of the
         ' live grid.
@@ -487,7 +487,7 @@ Public Module Export
 
     End Function
 
-    Public Sub ExportSinFormato(ByVal varTempOpenDLg As Integer)
+    Public Sub ExportSinFormato(ByVal TipoFichero As Integer)
 
         Dim SaveLang As System.Globalization.CultureInfo
         SaveLang = System.Threading.Thread.CurrentThread.CurrentCulture
