@@ -288,7 +288,7 @@ Public Class frmInformes
         Else
             Dim archivo As String = ""
             ' archivo stays empty when the export is cancelled or fails.
-            ExportCube(3, 0, False, archivo)
+            ExportCube(3, GridExportFormat.HTML, False, archivo)
             If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
             , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -300,7 +300,7 @@ Public Class frmInformes
 
         Else
             Dim archivo As String = ""
-            ExportCube(2, 0, False, archivo)
+            ExportCube(2, GridExportFormat.HTML, False, archivo)
             If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
             , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -475,7 +475,7 @@ Public Class frmInformes
 
         Else
             Dim archivo As String = ""
-            ExportCube(1, 1, True, archivo)
+            ExportCube(1, GridExportFormat.Excel11, True, archivo)
             If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
         , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -511,7 +511,7 @@ Public Class frmInformes
 
         Else
             Dim archivo As String = ""
-            ExportCube(6, 2, False, archivo)
+            ExportCube(6, GridExportFormat.PDF, False, archivo)
             If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
        , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -599,7 +599,7 @@ Public Class frmInformes
         End If
         MostrarProgressBar("Email", "Guardando informe...", 2)
         PerformStep("Guardando informe...")
-        ExportCube(1, 1, True, archivo)
+        ExportCube(1, GridExportFormat.Excel11, True, archivo)
 
         Tab = FatTabCnt.SelectedItem
         Dim Cgrid As ContourGrid
@@ -805,7 +805,7 @@ Public Class frmInformes
 
         Else
             Dim archivo As String = ""
-            ExportCube(1, 0, True, archivo)
+            ExportCube(1, GridExportFormat.HTML, True, archivo)
             If archivo <> "" Then MessageBox.Show("Proceso de exportación completado." _
         , "PELRAVEL Visualizer", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
